@@ -110,13 +110,11 @@ Public Class IPAddress
 
     ' This can be used to return the .NET Framework's type
     Public Function ToIPAddress() As System.Net.IPAddress
-        Dim res As System.Net.IPAddress
         Try
-            res = Net.IPAddress.Parse(_strAddress)
+            Return Net.IPAddress.Parse(_strAddress)
         Catch ex As Exception
             ' The original parse error is kept as the inner exception.
             Throw New ApplicationException("Error in ToIPAddress(): Address fails System.Net.IPAddress.Parse()", ex)
         End Try
-        Return res
     End Function
 End Class
